@@ -75,7 +75,7 @@ Public Class ItemsEventTests
   Public Sub ACollectionOwnedByAPlainListViewThrowsAfterAdding()
     Dim items As New ListViewNewEventVb.ListViewItemCollectionNewEvent(New ListView())
     Assert.Throws(Of InvalidCastException)(Sub() items.Add(New ListViewItem("a")))
-    Assert.Equal(1, items.Count)
+    Assert.Single(items)
   End Sub
 
 End Class

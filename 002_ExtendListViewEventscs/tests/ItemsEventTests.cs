@@ -65,6 +65,6 @@ public class ItemsEventTests
     {
         var items = new ListViewNewEventCs.ListViewItemCollectionNewEvent(new ListView());
         Assert.Throws<InvalidCastException>(() => items.Add(a));
-        Assert.Equal(1, items.Count);
+        Assert.Single(items);
     }
 }
