@@ -97,6 +97,9 @@ Public Class ListViewNewEventVb
     ElseIf TypeOf item Is String Then
       Items.Add(New ListViewItem(CStr(item)))
     ElseIf TypeOf item Is String() Then
+      For Each text As String In CType(item, String())
+        Items.Add(New ListViewItem(text))
+      Next
     End If
   End Sub
 

@@ -60,8 +60,9 @@ Public Class ItemsEventTests
     lv.Feed(New ListViewItem("a"))
     lv.Feed({New ListViewItem("b"), New ListViewItem("c")})
     lv.Feed("d")
+    lv.Feed({"e", "f"})
     lv.Feed(5)
-    Assert.Equal({"added a 1", "range 2 3", "added d 4"}, log)
+    Assert.Equal({"added a 1", "range 2 3", "added d 4", "added e 5", "added f 6"}, log)
   End Sub
 
   <Fact>
