@@ -1,5 +1,4 @@
 using System.Windows.Forms;
-using WinForms = System.Windows.Forms;
 
 namespace ExtendListViewEvents.cs
 {
@@ -8,9 +7,9 @@ namespace ExtendListViewEvents.cs
     /// </summary>
     public class ListViewNewEventCs : ListView
     {
-        public delegate void ListViewItemDelegate(WinForms.ListViewItem item);
-        public delegate void ListViewItemRangeDelegate(WinForms.ListViewItem[] item);
-        public delegate void ListViewRemoveDelegate(WinForms.ListViewItem item);
+        public delegate void ListViewItemDelegate(ListViewItem item);
+        public delegate void ListViewItemRangeDelegate(ListViewItem[] item);
+        public delegate void ListViewRemoveDelegate(ListViewItem item);
         public delegate void ListViewRemoveAtDelegate(int index, ListViewItem item);
 
         private ListViewItemDelegate itemAdded;
@@ -49,12 +48,12 @@ namespace ExtendListViewEvents.cs
             Items = new ListViewItemCollectionNewEvent(this);
         }
 
-        private void AddedItem(WinForms.ListViewItem lvi)
+        private void AddedItem(ListViewItem lvi)
         {
             itemAdded?.Invoke(lvi);
         }
 
-        private void AddedItemRange(WinForms.ListViewItem[] lvi)
+        private void AddedItemRange(ListViewItem[] lvi)
         {
             itemRangeAdded?.Invoke(lvi);
         }
