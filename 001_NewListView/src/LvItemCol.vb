@@ -84,7 +84,7 @@ Public Class ListViewNewEventVb
 
 #End Region
 
-#Region "Public Methods"
+#Region "Protected Methods"
 
   ''' <summary>
   ''' A ListViewItem array raises one ItemRangeAdded, not one ItemAdded per item.
